@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="~/PharmacyStore/MonthlyStockProcess.aspx.vb" Inherits="PharmacyStore_MonthlyStockProcess"%>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="~/PharmacyStore/MonthlyStockProcess.aspx.vb" Inherits="PharmacyStore_MonthlyStockProcess"%>
 
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -201,7 +201,7 @@ label[for="RadStock"],label[for="RadOutlet"]
                                     </asp:DropDownList>
                                 </td>
                                 <td style="width: .02%; text-align: left">
-                                    <input type="radio" class="radType" name="radType" id="RadStock" runat="server" value="S" checked="checked" /><label for="RadStock">Store</label>
+                                    <input type="radio" class="radType" name="radType" id="RadStock" runat="server" value="S" checked="true" /><label for="RadStock">Store</label>
                                     <input type="radio" class="radType" name="radType" id="RadOutlet" runat="server" value="O" /><label for="RadOutlet">Outlet</label>
                                 </td>
                                 <td style="width: .2%">

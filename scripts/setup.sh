@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# Installs what is missing (Debian's packages, the npm packages) and builds src/bin/App.dll.
+set -euo pipefail
+. "$(dirname "$0")/env.sh"
+need=()
+command -v mono >/dev/null || need+=(mono-complete)
+command -v fastcgi-mono-server4 >/dev/null || need+=(mono-fastcgi-server4)
+command -v nginx >/dev/null || need+=(nginx-light)
+command -v curl >/dev/null || need+=(curl)
+[ -x /usr/lib/postgresql/15/bin/initdb ] || need+=(postgresql-15)
+if [ ${#need[@]} -gt 0 ]; then
+    apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q "${need[@]}"
+fi
+(cd "$ROOT/src" && npm ci --no-audit --no-fund --loglevel=error)
+dotnet build "$ROOT/src/App.vbproj" -nologo -v q

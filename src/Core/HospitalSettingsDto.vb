@@ -1,0 +1,6 @@
+Namespace Datamate.Mediware.CAS.Core
+
+    Public Class HospitalSettingsDto
+        Public Property CentralStore As Boolean
+    End Class
+End Namespace
