@@ -233,7 +233,7 @@ label[for="RadStock"],label[for="RadOutlet"]
                                                    
                                                          <th colspan="2" style="height: 18px; background-color: #CEECF5; border-bottom: 1px solid Black;
                                                         border-left: 1px solid Black; border-right: 1px solid Black; padding-left: 4px;">
-                                                        <label id="lblDescription" runat="server">
+                                                        <label id="rptMonthlyStockInfo_lblDescription" runat="server" clientidmode="Static">
                                                                 Store</label>
                                                         <input type="checkbox" id="chkSelectAll" runat="server" style="margin-left: 5px;" accesskey="A"/>
                                                         </th>
