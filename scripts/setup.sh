@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Installs what is missing (Debian's packages, the npm packages) and builds src/bin/App.dll.
+# Installs what is missing (Debian's packages) and builds src/bin/App.dll (which installs the npm packages).
 set -euo pipefail
 . "$(dirname "$0")/env.sh"
 need=()
@@ -11,5 +11,4 @@ command -v curl >/dev/null || need+=(curl)
 if [ ${#need[@]} -gt 0 ]; then
     apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q "${need[@]}"
 fi
-(cd "$ROOT/src" && npm ci --no-audit --no-fund --loglevel=error)
 dotnet build "$ROOT/src/App.vbproj" -nologo -v q

@@ -30,7 +30,8 @@ Public Class AppClient
         For Each field In fields
             form(field.Key) = field.Value
         Next
-        Html = http.PostAsync(PagePath, New FormUrlEncodedContent(form)).Result.Content.ReadAsStringAsync().Result
+        Dim body As String = String.Join("&", form.Select(Function(f) f.Key & "=" & WebUtility.UrlEncode(f.Value)))
+        Html = http.PostAsync(PagePath, New StringContent(body, Text.Encoding.UTF8, "application/x-www-form-urlencoded")).Result.Content.ReadAsStringAsync().Result
         Return Html
     End Function
 

@@ -12,12 +12,114 @@
         type="text/css" />
     <link href="../CSS/jquery.datetimepicker.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/jquery-DT-pagination.css" rel="stylesheet" type="text/css" />
+    <script type="text/javascript" src="../node_modules/jquery/jquery.min.js"></script>
+    <script type="text/javascript" src="../node_modules/jquery-ui-bundle/jquery-ui.min.js"></script>
     <script type="text/javascript">
         
         var objWeb = parent.window.frames['WebTab'];
         if (window.name == "WebTab") {
             objWeb = parent.window.frames['WebTab1'];
         }
+
+        var ProcessMessages = {
+            "success": "The month is processed.",
+            "AlertMsg1": "This is not the outlet's next month to close.",
+            "AlertMsg2": "Issues to the outlet in this month are not marked received.",
+            "AlertMsg3": "Returns of the outlet in this month are not marked accepted.",
+            "AlertMsg4": "This is not the store's next month to close.",
+            "AlertMsg5": "The month is before the outlet's opening month.",
+            "Error1": "The opening date is missing.",
+            "Error2": "The month has not ended yet.",
+            "Error Happens": "The month could not be checked.",
+            "Failure": "The month could not be processed.",
+            "Invalid Entry!": "Invalid entry."
+        };
+
+        function ExtractStr(sText) {
+            return $.trim(sText);
+        }
+
+        function CreateDesc(sValue) {
+            return sValue.split("^")[1];
+        }
+
+        function FetchMonthlystock() {
+            $("#btSearch").click();
+        }
+
+        function SetPagination() {
+            var rows = $(".chkchkRow").closest("tr"), pageSize = 10;
+            if (rows.length <= pageSize) return;
+            var pager = $('<div id="divPagination" class="dataTables_paginate"></div>').insertAfter("#SearchListDiv");
+            for (var i = 0; i * pageSize < rows.length; i++) {
+                $('<a href="#" class="paginate_button" style="margin: 0 3px;"></a>').text(i + 1).appendTo(pager);
+            }
+            pager.find("a").click(function () {
+                var page = $(this).index();
+                rows.hide().slice(page * pageSize, (page + 1) * pageSize).show();
+                pager.find("a").removeClass("paginate_active").eq(page).addClass("paginate_active");
+                return false;
+            }).first().click();
+        }
+
+        function CountSelected() {
+            $("#hidSelcount").val($(".chkchkRow input:checked").length);
+        }
+
+        function CallPageMethod(sMethod, paramData) {
+            var answer = "Failure";
+            $.ajax({ type: "POST", url: "MonthlyStockProcess.aspx/" + sMethod, async: false, data: JSON.stringify({ paramData: paramData }),
+                contentType: "application/json; charset=utf-8", dataType: "json", success: function (response) { answer = response.d; } });
+            return answer;
+        }
+
+        function ProcessMonthlyStock() {
+            var rows = $(".chkchkRow input:checked").closest("tr");
+            if (rows.length == 0) {
+                alert("Select the stores or outlets to process.");
+                return false;
+            }
+            var rowData = rows.map(function () {
+                var row = $(this), field = function (sName) { return row.find("[id*=" + sName + "]").val(); };
+                return { opendate: field("hidOpeningDate"), processdate: field("hidProcessDate"), lastDate: field("hidLastDate"),
+                    sCode: field("hidOutletCode"), sType: field("hidType"), mhCode: field("hidMhCode") };
+            }).get();
+            for (var i = 0; i < rowData.length; i++) {
+                var answer = CallPageMethod("ValidateStoreorOutlet", rowData[i]);
+                if (answer != "success") {
+                    alert(rowData[i].sType + " " + rowData[i].sCode + ": " + (ProcessMessages[answer] || answer));
+                    return false;
+                }
+            }
+            var paramData = { sCount: String(rowData.length) };
+            $.each(rowData[0], function (sKey) {
+                paramData[sKey] = $.map(rowData, function (data) { return data[sKey]; }).join(",");
+            });
+            answer = CallPageMethod("StoreorOutlet_Process", paramData);
+            alert(ProcessMessages[answer] || answer);
+            FetchMonthlystock();
+            return false;
+        }
+
+        function CloseScreen() {
+            if (objWeb) {
+                objWeb.location.href = "about:blank";
+            } else {
+                window.close();
+            }
+            return false;
+        }
+
+        $(document).on("click", "[id$=chkSelectAll]", function () {
+            $(".chkchkRow input").prop("checked", this.checked);
+            CountSelected();
+        });
+        $(document).on("click", ".chkchkRow input", CountSelected);
+        $(document).on("click", "#btnProcess", ProcessMonthlyStock);
+        $(document).on("click", "#CloseButton", CloseScreen);
+        $(document).on("keydown", "#txtOutlet, #txtStock", function (event) {
+            if (event.keyCode === 13) event.preventDefault(); // Enter looks the name up (keyup below) instead of submitting the form
+        });
 
         $(document).ready(function () {
             $("#txtOutlet, #txtStock").keyup(function (event) {
@@ -222,7 +324,7 @@ label[for="RadStock"],label[for="RadOutlet"]
                     </div>
                     <div id="SearchListDiv" runat="server" class="LGBorder" style="color: Black; width: 100%; margin-top: 5px;box-sizing:border-box;">
                         <table width="99.9%" cellpadding="0" cellspacing="0">
-                            <tr style="height: 15px; overflow: auto; display: block; float: left; width: 100%;">
+                            <tr style="min-height: 15px; overflow: auto; display: block; float: left; width: 100%;">
                                 <td style="width: 100%; border: black;">
                                     <div style='float: left; overflow: auto; width: 100%;'>
                                         <asp:Repeater ID="rptMonthlyStockInfo" runat="server">
