@@ -7,7 +7,7 @@ Namespace Datamate.Mediware.CAS.SqlDataLayer
         ' The month to close next: the month after the last one processed, or the opening month when none was.
         Private Const NextMonth As String = "COALESCE({1} + interval '1 month', date_trunc('month', {0}))"
 
-        ' The columns the list binds, from the opening date {0}, the last month processed {1}, the place's code, name and hospital.
+        ' The columns the list binds, from the place's opening date, last month processed, type, code, name and hospital.
         Private Shared Function ListColumns(ByVal strOpenDate As String, ByVal strLastMonth As String, ByVal strType As String, ByVal strCode As String, ByVal strDesc As String, ByVal strMhCode As String) As String
             Dim strNext As String = String.Format(NextMonth, strOpenDate, strLastMonth)
             Return "SELECT " & strDesc & " AS ""OUC_DESC"", " & strCode & " AS ""OU_CODE"", '" & strType & "' AS ""Type"", " &
