@@ -19,9 +19,12 @@ ln -sf ../stubs/SignIn.aspx "$ROOT/src/SignIn.aspx"
 for pidfile in "$RUN/fastcgi.pid" "$RUN/nginx.pid"; do
     [ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null && sleep 1 || true
 done
-PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all setsid nohup fastcgi-mono-server4 /applications=/:"$ROOT/src" \
-    /socket=tcp:127.0.0.1:$FASTCGI_PORT >"$RUN/fastcgi.log" 2>&1 < /dev/null &
-echo $! > "$RUN/fastcgi.pid"
+start_fastcgi() {
+    PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all setsid nohup fastcgi-mono-server4 /applications=/:"$ROOT/src" \
+        /socket=tcp:127.0.0.1:$FASTCGI_PORT >"$RUN/fastcgi.log" 2>&1 < /dev/null &
+    echo $! > "$RUN/fastcgi.pid"
+}
+start_fastcgi
 mkdir -p "$RUN/nginx"
 cat > "$RUN/nginx.conf" <<CONF
 pid $RUN/nginx.pid;
@@ -47,9 +50,14 @@ http {
 }
 CONF
 nginx -c "$RUN/nginx.conf"
+# Wait for the first page; a fastcgi-mono-server4 that took the connection but never answered
+# (seen once here) is started again.
 for i in $(seq 60); do
-    code=$(curl -s -o /dev/null -w '%{http_code}' "http://127.0.0.1:$WEB_PORT/SignIn.aspx" || true)
-    [ "$code" != "000" ] && [ "$code" != "502" ] && break
+    code=$(curl -s -m 30 -o /dev/null -w '%{http_code}' "http://127.0.0.1:$WEB_PORT/SignIn.aspx" || true)
+    case "$code" in
+        302) break ;;
+        000|504) kill "$(cat "$RUN/fastcgi.pid")"; sleep 1; start_fastcgi ;;
+    esac
     sleep 1
 done
 echo "Open: http://127.0.0.1:$WEB_PORT/SignIn.aspx?UserCode=U1&UserName=U1&HoCode=H1&StoreCounter=1"
