@@ -12,6 +12,7 @@
         type="text/css" />
     <link href="../CSS/jquery.datetimepicker.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/jquery-DT-pagination.css" rel="stylesheet" type="text/css" />
+    <link href="../node_modules/jquery-ui-bundle/jquery-ui.min.css" rel="stylesheet" type="text/css" />
     <script type="text/javascript" src="../node_modules/jquery/jquery.min.js"></script>
     <script type="text/javascript" src="../node_modules/jquery-ui-bundle/jquery-ui.min.js"></script>
     <script type="text/javascript">
@@ -122,7 +123,7 @@
         });
 
         $(document).ready(function () {
-            $("#txtOutlet, #txtStock").keyup(function (event) {
+            $(document).on("keyup", "#txtOutlet, #txtStock", function (event) {
                 if (event.keyCode === 13) {
                     BindAutoCompleteEvent.apply(this);
                     $('#' + $(this).attr('id')).autocomplete("search");
@@ -393,7 +394,6 @@ label[for="RadStock"],label[for="RadOutlet"]
                                     Style="font-size: 11px;background: white;border: 1px solid gray;padding: 3px;">
                                  </asp:Label>                                    
                         </div>
-                    </div>
                     <div id="divFooterButtons" style="width: 64%; float: right;text-align:right;">
                         <asp:Button ID="btnProcess" runat="server" CssClass="NewButton" Text="Process [Alt+P] " ToolTip="Process [Alt+P]"
                             AccessKey="P" />
@@ -402,7 +402,6 @@ label[for="RadStock"],label[for="RadOutlet"]
                         <asp:Button ID="MsgButton" runat="server" Text="" class="NewButton"
                             Style="padding: 5px; height: 37px; width: 100px; top: 0px; left: 0px; display: none" />
                     </div>
-                </div>
             </ContentTemplate>
             <Triggers>
                 <asp:AsyncPostBackTrigger ControlID="btnProcess" EventName="Click" />
