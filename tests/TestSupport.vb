@@ -66,8 +66,7 @@ Public Class Db
     End Function
 
     Public Shared Function Scalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-        Using con As New NpgsqlConnection(ConnectionString)
-            con.Open()
+        Using con As NpgsqlConnection = Open()
             Dim cmd As New NpgsqlCommand(sql, con)
             For Each value As Object In values
                 cmd.Parameters.Add(New NpgsqlParameter() With {.Value = value})
