@@ -1,12 +1,6 @@
 ' Jobs 1-4: open the page, search stores and outlets, change the hospital; and the rules the list rests on.
 Public Class PageTests
 
-    Private Shared Function SignedInWithAddRight(ByVal mhCode As String) As AppClient
-        Dim user As String = Db.NewCode("U")
-        Db.Scalar("INSERT INTO UserRights VALUES ($1, 'PS', 'MONSTCKPROCESS', $2, true)", user, mhCode)
-        Return New AppClient(user, mhCode)
-    End Function
-
     Private Shared Function Search(ByVal client As AppClient, ByVal radType As String, ByVal mhCode As String, Optional ByVal storeCode As String = "", Optional ByVal outletCode As String = "") As String
         Return client.PostBack(New Dictionary(Of String, String) From {{"radType", radType}, {"cmbDefaultHospital", mhCode},
             {"hidStockCode", storeCode}, {"hidOutletCode", outletCode}, {"btSearch", "Search [Alt+S]"}})
@@ -17,7 +11,7 @@ Public Class PageTests
         Dim mhCode As String = Db.Hospital("Open")
         Dim store As String = Db.NewCode("S")
         Db.Store(store, mhCode, #1/15/2025 9:30:00 AM#)
-        Dim html As String = SignedInWithAddRight(mhCode).Html
+        Dim html As String = AppClient.SignedInWithAddRight(mhCode).Html
         Assert.Matches("<select name=""cmbDefaultHospital""[^>]*>\s*<option selected=""selected"" value=""0"">All</option>", html)
         Assert.Contains("<option value=""" & mhCode & """>Open " & mhCode & "</option>", html)
         Assert.Contains("|Store " & store & "|15/01/2025||Jan-2025|Open " & mhCode, String.Join(vbLf, AppClient.Rows(html)))
@@ -38,7 +32,7 @@ Public Class PageTests
         Dim outlet As String = Db.NewCode("O")
         Db.Store(Db.NewCode("S"), mhCode, #2/1/2025#)
         Db.Outlet(outlet, mhCode, #3/10/2025#)
-        Dim html As String = Search(SignedInWithAddRight(mhCode), "O", mhCode)
+        Dim html As String = Search(AppClient.SignedInWithAddRight(mhCode), "O", mhCode)
         Assert.Equal({"1|Outlet " & outlet & "|10/03/2025||Mar-2025|Outlets " & mhCode}, AppClient.Rows(html))
         Assert.Contains("$('#rptMonthlyStockInfo_lblDescription').html('Outlet')", html)
         Assert.Contains("<label id=""rptMonthlyStockInfo_lblDescription"">", html)
@@ -50,7 +44,7 @@ Public Class PageTests
         Dim store1 As String = Db.NewCode("S"), store2 As String = Db.NewCode("S")
         Db.Store(store1, first, #1/1/2025#)
         Db.Store(store2, second, #1/1/2025#)
-        Dim client As AppClient = SignedInWithAddRight(first)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(first)
         Dim html As String = client.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "cmbDefaultHospital"}, {"radType", "S"}, {"cmbDefaultHospital", second}})
         Assert.Equal({"1|Store " & store2 & "|01/01/2025||Jan-2025|Second " & second}, AppClient.Rows(html))
     End Sub
@@ -81,7 +75,7 @@ Public Class PageTests
             Db.Store(stores(i), mhCode, #1/1/2025#)
             Db.Outlet(outlets(i), mhCode, #1/1/2025#, If(i = 0, CObj(#2/1/2025#), Nothing))
         Next
-        Dim client As AppClient = SignedInWithAddRight(mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
         Assert.Equal({"1|Store " & stores(1) & "|01/01/2025||Jan-2025|Filter " & mhCode}, AppClient.Rows(Search(client, "S", mhCode, storeCode:=stores(1))))
         Assert.Equal({"1|Outlet " & outlets(0) & "|01/01/2025|Feb-2025|Mar-2025|Filter " & mhCode}, AppClient.Rows(Search(client, "O", mhCode, outletCode:=outlets(0))))
         Assert.Equal({"1|Outlet " & outlets(1) & "|01/01/2025||Jan-2025|Filter " & mhCode}, AppClient.Rows(Search(client, "O", mhCode, outletCode:=outlets(1))))
@@ -94,7 +88,7 @@ Public Class PageTests
         Dim processed As String = "A" & Db.NewCode("S"), fresh As String = "B" & Db.NewCode("S")
         Db.Store(processed, mhCode, #11/2/2024#, #12/1/2024#)
         Db.Store(fresh, mhCode, #3/20/2025 4:45:00 PM#)
-        Dim html As String = Search(SignedInWithAddRight(mhCode), "S", mhCode)
+        Dim html As String = Search(AppClient.SignedInWithAddRight(mhCode), "S", mhCode)
         Assert.Equal({"1|Store " & processed & "|02/11/2024|Dec-2024|Jan-2025|Months " & mhCode,
                       "2|Store " & fresh & "|20/03/2025||Mar-2025|Months " & mhCode}, AppClient.Rows(html))
         Assert.Contains("value=""01/01/2025 12:00:00 AM""", html)

@@ -39,7 +39,7 @@ Public Class ProcessTests
         Db.Store(store, mhCode, #1/15/2025#)
         Db.Movement("Store", store, mhCode, "ITEM1", #1/20/2025#, 10)
         Db.Movement("Store", store, mhCode, "ITEM1", #1/25/2025#, -4, "ISSUE", True)
-        Dim client As New AppClient(Db.NewCode("U"), mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
         Assert.Equal("success", client.PageMethod("StoreorOutlet_Process", Rows({store, "Store", mhCode, Month(#1/15/2025#), Month(#1/1/2025#)})))
         Assert.Equal("0.000/10.000/4.000/6.000", Closing("Store", store, mhCode, #1/1/2025#, "ITEM1"))
         Dim html As String = client.PostBack(New Dictionary(Of String, String) From {{"radType", "S"}, {"cmbDefaultHospital", mhCode}, {"btSearch", "Search"}})
@@ -81,9 +81,10 @@ Public Class ProcessTests
         Dim mhCode As String = Db.Hospital("Refuse")
         Dim store As String = Db.NewCode("S")
         Db.Store(store, mhCode, #1/15/2025#)
-        Dim client As New AppClient(Db.NewCode("U"), mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
         Dim row = {store, "Store", mhCode, Month(#1/15/2025#), Month(#1/1/2025#)}
         Dim process = Function(paramData As Dictionary(Of String, String)) client.PageMethod("StoreorOutlet_Process", paramData)
+        Assert.Equal("Failure", New AppClient(Db.NewCode("U"), mhCode).PageMethod("StoreorOutlet_Process", Rows(row)))
         Dim miscounted = Rows(row)
         miscounted("sCount") = "2"
         Assert.Equal("Invalid Entry!", process(miscounted))
@@ -103,7 +104,7 @@ Public Class ProcessTests
         Dim mhCode As String = Db.Hospital("Locked")
         Dim outlet As String = Db.NewCode("O")
         Db.Outlet(outlet, mhCode, #1/15/2025#)
-        Dim client As New AppClient(Db.NewCode("U"), mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
         Using con = Db.Open(), tran = con.BeginTransaction()
             Call New Npgsql.NpgsqlCommand("LOCK TABLE MonthStock IN ACCESS EXCLUSIVE MODE", con).ExecuteNonQuery()
             Assert.Equal("Cannot delete from table at the moment. Please try after some time.",
@@ -122,7 +123,7 @@ Public Class ProcessTests
         Db.Movement("Outlet", outlet, mhCode, "B", #2/1/2025#, 7, "ISSUE", True)
         Db.Movement("Outlet", outlet, mhCode, "A", #2/28/2025#, -3, "RETURN", True)
         Db.Movement("Outlet", outlet, mhCode, "A", #3/1/2025#, 100, "ISSUE", True)
-        Dim client As New AppClient(Db.NewCode("U"), mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
         For Each day As Date In {#1/1/2025#, #2/1/2025#}
             Assert.Equal("success", client.PageMethod("StoreorOutlet_Process", Rows({outlet, "Outlet", mhCode, Month(#1/15/2025#), Month(day)})))
         Next
@@ -140,7 +141,9 @@ Public Class ProcessTests
         Db.Store(bad, mhCode, #1/15/2025#)
         Db.Movement("Store", good, mhCode, "ITEM1", #1/20/2025#, 10)
         Db.Movement("Store", bad, mhCode, "ITEM1", #1/20/2025#, -1, "ISSUE")
-        Dim client As New AppClient(Db.NewCode("U"), mhCode)
+        Dim client As AppClient = AppClient.SignedInWithAddRight(mhCode)
+        Assert.Equal(("Incorrect Processing Date. Expected Jan-2025 for Store " & bad).Substring(0, 60), client.PageMethod("StoreorOutlet_Process",
+            Rows({good, "Store", mhCode, Month(#1/15/2025#), Month(#1/1/2025#)}, {bad, "Store", mhCode, Month(#1/15/2025#), ""})))
         Assert.Equal("Store to Store Issue not marked.", client.PageMethod("StoreorOutlet_Process",
             Rows({good, "Store", mhCode, Month(#1/15/2025#), Month(#1/1/2025#)}, {bad, "Store", mhCode, Month(#1/15/2025#), Month(#1/1/2025#)})))
         Assert.Null(Closing("Store", good, mhCode, #1/1/2025#, "ITEM1"))

@@ -17,6 +17,13 @@ Public Class AppClient
         Html = GetText("/SignIn.aspx?UserCode=" & userCode & "&UserName=" & If(userName, userCode) & "&HoCode=" & hoCode & "&StoreCounter=1")
     End Sub
 
+    ' A new user with the page's Add right in the hospital, signed in there.
+    Public Shared Function SignedInWithAddRight(ByVal mhCode As String) As AppClient
+        Dim user As String = Db.NewCode("U")
+        Db.Scalar("INSERT INTO UserRights VALUES ($1, 'PS', 'MONSTCKPROCESS', $2, true)", user, mhCode)
+        Return New AppClient(user, mhCode)
+    End Function
+
     Public Function GetText(ByVal path As String) As String
         Return http.GetStringAsync(path).Result
     End Function

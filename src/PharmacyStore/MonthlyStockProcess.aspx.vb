@@ -154,6 +154,8 @@ Partial Class PharmacyStore_MonthlyStockProcess
     <System.Web.Services.WebMethod()>
     Public Shared Function StoreorOutlet_Process(paramData As Dictionary(Of String, String)) As String
         Try
+            Dim objuserprofileDAL As New UserProfileDAL
+            If objuserprofileDAL.GetUserRightsByUniqueid(CStr(System.Web.HttpContext.Current.Session("UserCode")), "PS", "MONSTCKPROCESS", CStr(System.Web.HttpContext.Current.Session("HoCode"))).Add = False Then Return "Failure"
             Dim objPharmacyStore As New Datamate.Mediware.CAS.Domain.PharmacyStoreBLL
             Dim objFunction As New GenFunction
             Dim objFunction1 As New GenFunction
@@ -203,6 +205,9 @@ Partial Class PharmacyStore_MonthlyStockProcess
             Dim processdateDt As Date
             For i As Integer = 0 To sCodes.Count - 1
                 objPharmacyStoreDtoParam = New PharmacyStoreDTO()
+                openingdateDt = Nothing
+                processdateDt = Nothing
+                lastDateDt = Nothing
                 If (Not IsNothing(openingdatefn(i))) And (openingdatefn(i) <> "") Then
                     objFunction.ConvertToDate(openingdatefn(i), openingdateDt, "dd/MM/yyyy hh:mm:ss tt")
                 End If
