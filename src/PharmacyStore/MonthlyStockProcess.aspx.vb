@@ -3,7 +3,6 @@ Imports Datamate.Mediware.CAS.Domain
 Imports System.Data
 Imports System.Web.UI
 Imports Datamate.Mediware.CAS.SqlDataLayer
-Imports System.Text
 
 Partial Class PharmacyStore_MonthlyStockProcess
     Inherits System.Web.UI.Page
@@ -35,14 +34,11 @@ Partial Class PharmacyStore_MonthlyStockProcess
     End Sub
 
     Private Sub SearchMonthlyStockDetails()
-        Dim objSettingsBL As New SettingsBLL
         Dim objPharmacyStoreBL As New Datamate.Mediware.CAS.Domain.PharmacyStoreBLL
-        Dim objhospitalDto As New HospitalSettingsDto
         Dim Query As String = ""
         Dim OutletQuery As String = ""
         Dim StockQuery As String = ""
         Dim StockOrOutletDT As New DataTable
-        Dim objFunction As New GenFunction
         If cmbDefaultHospital.SelectedValue.Trim.Length > 0 And cmbDefaultHospital.SelectedValue <> "0" Then
             Query += " And Prc_Mhcode = '" & cmbDefaultHospital.SelectedValue.Trim.Replace("'", "''") & "' "
             OutletQuery += " And Outlet.Ouc_Mhcode = '" & cmbDefaultHospital.SelectedValue.Trim.Replace("'", "''") & "' "
@@ -158,7 +154,6 @@ Partial Class PharmacyStore_MonthlyStockProcess
             If objuserprofileDAL.GetUserRightsByUniqueid(CStr(System.Web.HttpContext.Current.Session("UserCode")), "PS", "MONSTCKPROCESS", CStr(System.Web.HttpContext.Current.Session("HoCode"))).Add = False Then Return "Failure"
             Dim objPharmacyStore As New Datamate.Mediware.CAS.Domain.PharmacyStoreBLL
             Dim objFunction As New GenFunction
-            Dim objFunction1 As New GenFunction
             Dim response As String
             Dim lastDatefn As String()
             Dim openingdatefn As String()
@@ -287,12 +282,8 @@ Partial Class PharmacyStore_MonthlyStockProcess
     End Sub
 
     Private Sub EditDelRights()
-        Dim objMenuBLL As New Datamate.Mediware.CAS.Domain.MenuBLL
-        Dim dtrights As New DataTable
-        Dim sbJsonMessage As StringBuilder = New StringBuilder()
-        Dim UserRightsDto As New UserRightsDto
         Dim objuserprofileDAL As New UserProfileDAL
-        UserRightsDto = objuserprofileDAL.GetUserRightsByUniqueid(CStr(Session("UserCode")), "PS", "MONSTCKPROCESS", CStr(Session("HoCode")))
+        Dim UserRightsDto As UserRightsDto = objuserprofileDAL.GetUserRightsByUniqueid(CStr(Session("UserCode")), "PS", "MONSTCKPROCESS", CStr(Session("HoCode")))
         If UserRightsDto.Add = True Then
             btnProcess.Visible = True
         Else
