@@ -84,28 +84,22 @@ Partial Class PharmacyStore_MonthlyStockProcess
             Dim openingdateDt As Date
             Dim processdateDt As Date
             Dim response As Object
-            response = New Object
             Dim objFunction As New GenFunction
-            Dim objFunction1 As New GenFunction
-            Dim mhCode As String
-            Dim openDate As String
-            openDate = paramData("opendate")
             If (Not IsNothing(paramData("opendate"))) And (paramData("opendate") <> "") Then
                 objFunction.ConvertToDate(paramData("opendate"), openingdateDt, "dd/MM/yyyy hh:mm:ss tt")
-                objFunction.ConvertToDate(openDate, openingdateDt, "dd/MM/yyyy hh:mm:ss tt")
             Else
                 Return "Error1"
             End If
 
             If (Not IsNothing(paramData("processdate"))) And (paramData("processdate") <> "") Then
-                objFunction1.ConvertToDate(paramData("processdate"), processdateDt, "dd/MM/yyyy hh:mm:ss tt")
+                objFunction.ConvertToDate(paramData("processdate"), processdateDt, "dd/MM/yyyy hh:mm:ss tt")
             End If
             If (Not IsNothing(paramData("lastDate"))) And (paramData("lastDate") <> "") Then
-                objFunction1.ConvertToDate(paramData("lastDate"), lastDateDt, "dd/MM/yyyy hh:mm:ss tt")
+                objFunction.ConvertToDate(paramData("lastDate"), lastDateDt, "dd/MM/yyyy hh:mm:ss tt")
             End If
             Dim sCode As String = paramData("sCode")
             Dim sType As String = paramData("sType")
-            mhCode = paramData("mhCode")
+            Dim mhCode As String = paramData("mhCode")
 
             If DateTime.Compare(processdateDt.AddMonths(1), DateTime.Now.Date) > 0 Then
                 Return "Error2"
@@ -155,44 +149,16 @@ Partial Class PharmacyStore_MonthlyStockProcess
             Dim objPharmacyStore As New Datamate.Mediware.CAS.Domain.PharmacyStoreBLL
             Dim objFunction As New GenFunction
             Dim response As String
-            Dim lastDatefn As String()
-            Dim openingdatefn As String()
-            Dim processdatefn As String()
+            Dim openingDates As String() = paramData("opendate").Split(","c)
+            Dim processDates As String() = paramData("processdate").Split(","c)
+            Dim lastDates As String() = paramData("lastDate").Split(","c)
+            Dim sCodes As String() = paramData("sCode").Split(","c)
+            Dim sTypes As String() = paramData("sType").Split(","c)
+            Dim mhCodes As String() = paramData("mhCode").Split(","c)
+            Dim stockCount As String = paramData("sCount")
 
-            Dim openDate As String
-            openDate = paramData("opendate")
-            openingdatefn = openDate.Split(","c)
-
-            Dim processdate As String
-            processdate = paramData("processdate")
-            processdatefn = processdate.Split(","c)
-
-            Dim lastDate As String
-            lastDate = paramData("lastDate")
-            lastDatefn = lastDate.Split(","c)
-
-            Dim sCode As String
-            sCode = paramData("sCode")
-            Dim sCodes As String()
-            sCodes = sCode.Split(","c)
-
-            Dim sType As String
-            sType = paramData("sType")
-            Dim sTypes As String()
-            sTypes = sType.Split(","c)
-
-            Dim mhCode As String
-            mhCode = paramData("mhCode")
-            Dim mhCodes As String()
-            mhCodes = mhCode.Split(","c)
-
-            Dim stockCount As String
-            stockCount = paramData("sCount")
-
-            Dim objPharmacyStoreDto As PharmacyStoreDTO
-            objPharmacyStoreDto = New PharmacyStoreDTO()
-            Dim objPharmacyStoreDtoList As List(Of PharmacyStoreDTO)
-            objPharmacyStoreDtoList = New List(Of PharmacyStoreDTO)
+            Dim objPharmacyStoreDto As New PharmacyStoreDTO()
+            Dim objPharmacyStoreDtoList As New List(Of PharmacyStoreDTO)
             Dim objPharmacyStoreDtoParam As PharmacyStoreDTO
 
             Dim lastDateDt As Date
@@ -203,15 +169,15 @@ Partial Class PharmacyStore_MonthlyStockProcess
                 openingdateDt = Nothing
                 processdateDt = Nothing
                 lastDateDt = Nothing
-                If (Not IsNothing(openingdatefn(i))) And (openingdatefn(i) <> "") Then
-                    objFunction.ConvertToDate(openingdatefn(i), openingdateDt, "dd/MM/yyyy hh:mm:ss tt")
+                If (Not IsNothing(openingDates(i))) And (openingDates(i) <> "") Then
+                    objFunction.ConvertToDate(openingDates(i), openingdateDt, "dd/MM/yyyy hh:mm:ss tt")
                 End If
 
-                If (Not IsNothing(processdatefn(i))) And (processdatefn(i) <> "") Then
-                    objFunction.ConvertToDate(processdatefn(i), processdateDt, "dd/MM/yyyy hh:mm:ss tt")
+                If (Not IsNothing(processDates(i))) And (processDates(i) <> "") Then
+                    objFunction.ConvertToDate(processDates(i), processdateDt, "dd/MM/yyyy hh:mm:ss tt")
                 End If
-                If (Not IsNothing(lastDatefn(i))) And (lastDatefn(i) <> "") Then
-                    objFunction.ConvertToDate(lastDatefn(i), lastDateDt, "dd/MM/yyyy hh:mm:ss tt")
+                If (Not IsNothing(lastDates(i))) And (lastDates(i) <> "") Then
+                    objFunction.ConvertToDate(lastDates(i), lastDateDt, "dd/MM/yyyy hh:mm:ss tt")
                 End If
                 objPharmacyStoreDtoParam.OutorStoreCode = sCodes(i)
                 objPharmacyStoreDtoParam.sType = sTypes(i)
@@ -243,8 +209,8 @@ Partial Class PharmacyStore_MonthlyStockProcess
         Catch ex As Exception
             Dim objFunction As New GenFunction
             objFunction.AddToLogFile("Failed to ValidateStoreorOutlet :" & ex.Message, Nothing, "", "")
-            If ex.Message.ToString.Contains("Invalid Entry") Or ex.Message.ToString.Contains("Incorrect Processing Date") Or
-                ex.Message.ToString.Contains("Cannot delete from table") Then
+            If ex.Message.Contains("Invalid Entry") Or ex.Message.Contains("Incorrect Processing Date") Or
+                ex.Message.Contains("Cannot delete from table") Then
                 Return ex.Message
             Else
                 Return "Failure"
@@ -270,7 +236,7 @@ Partial Class PharmacyStore_MonthlyStockProcess
             cmbDefaultHospital.DataValueField = "MH_CODE"
             cmbDefaultHospital.DataTextField = "MHC_DESC"
             cmbDefaultHospital.DataBind()
-            cmbDefaultHospital.Items.Insert(0, New WebControls.ListItem("All", CStr(0)))
+            cmbDefaultHospital.Items.Insert(0, New WebControls.ListItem("All", "0"))
         End If
     End Sub
 
