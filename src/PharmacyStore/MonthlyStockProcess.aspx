@@ -131,15 +131,8 @@
                     {
                         if ($('.ui-autocomplete li').length) // check if any values are returned
                         {
-                            if ($('.ui-autocomplete').css('display') == 'block') // Check whether Autocomplete window is open
-                            {
-                                if ($('.ui-autocomplete li').length) // check if any values are returned
-                                {
-                                    $('#' + $(this).attr('id')).data("autocomplete")._trigger("select");
-                                    var text = $('#' + $(this).attr('id')).data('autocomplete').term;
-                                    $('#' + $(this).attr('id')).data("autocomplete")._trigger("change");
-                                }
-                            }
+                            $('#' + $(this).attr('id')).data("autocomplete")._trigger("select");
+                            $('#' + $(this).attr('id')).data("autocomplete")._trigger("change");
                         }
                     }
                 }
